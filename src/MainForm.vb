@@ -57,7 +57,7 @@ Public Class MainForm
 
     Private Sub btnImportItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles チェックしたオークションを再出品リストに取り込むToolStripMenuItem.Click, btnImportItem.Click
         '取り込み対象のページかどうかをURLをチェックして判別
-        If WebBrowser.Url.ToString.Contains("SellingListFin") = False Then
+        If WebBrowser.Url.ToString.Contains("ExhibitListFin") = False Then
             MessageBox.Show("終了した商品一覧のページを表示してからクリックして下さい。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If

@@ -30,12 +30,17 @@ Public Class Document
         ScriptTarget = target
     End Sub
 
+    ''' <summary>Escapes only the HTML marks (Mono's HtmlEncode also encodes Japanese text).</summary>
+    Friend Shared Function Escape(ByVal text As String) As String
+        Return text.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;").Replace("""", "&quot;")
+    End Function
+
     Private Shared Function Parse(ByVal source As String, ByVal contentType As String) As HtmlNode
         Dim parsed As New HtmlAgilityPack.HtmlDocument With {.OptionOutputOriginalCase = True}
         If String.IsNullOrEmpty(contentType) OrElse contentType.ToLowerInvariant().Contains("html") Then
             parsed.LoadHtml(source)
         Else
-            parsed.LoadHtml("<html><body>" & WebUtility.HtmlEncode(source) & "</body></html>")
+            parsed.LoadHtml("<html><body>" & Escape(source) & "</body></html>")
         End If
         Return parsed.DocumentNode
     End Function

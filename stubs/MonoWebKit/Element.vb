@@ -62,7 +62,7 @@ Public Class Element
             Return WebUtility.HtmlDecode(Html.InnerText)
         End Get
         Set(ByVal value As String)
-            Html.InnerHtml = WebUtility.HtmlEncode(value)
+            Html.InnerHtml = Document.Escape(value)
         End Set
     End Property
 
@@ -155,16 +155,16 @@ Public Class Element
                 Next
             Case "value"
                 If Html.Name = "textarea" Then
-                    Html.InnerHtml = WebUtility.HtmlEncode(value)
+                    Html.InnerHtml = Document.Escape(value)
                 ElseIf Html.Name = "select" Then
                     For Each item As HtmlNode In Html.Descendants("option")
                         If FieldValue(item) = value Then item.SetAttributeValue("selected", "selected") Else item.Attributes.Remove("selected")
                     Next
                 Else
-                    Html.SetAttributeValue("value", WebUtility.HtmlEncode(value))
+                    Html.SetAttributeValue("value", Document.Escape(value))
                 End If
             Case Else
-                Html.SetAttributeValue(name, WebUtility.HtmlEncode(value))
+                Html.SetAttributeValue(name, Document.Escape(value))
         End Select
     End Sub
 

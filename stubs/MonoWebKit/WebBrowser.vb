@@ -53,12 +53,12 @@ Public Class Engine
     Implements INavigation
 
     Private Current As Document
-    Private Context As Threading.SynchronizationContext
+    Private Host As Windows.Forms.Control
     Private Ticket As Integer
     Private ReadOnly Cookies As New CookieContainer()
 
     Public Function Load(ByVal handle As IntPtr, ByVal width As Integer, ByVal height As Integer) As Boolean
-        Context = Threading.SynchronizationContext.Current
+        Host = Windows.Forms.Control.FromHandle(handle)
         Return True
     End Function
 
@@ -88,12 +88,11 @@ Public Class Engine
 
     ''' <summary>
     ''' Loads the address (posting the body when there is one) on a worker thread, then shows the
-    ''' page on the thread that asked for it. Only the newest request is shown.
+    ''' page on the thread of the browser control. Only the newest request is shown.
     ''' </summary>
     Friend Sub Start(ByVal url As String, ByVal postBody As String)
         Dim mine As Integer = Threading.Interlocked.Increment(Ticket)
-        Dim owner As Threading.SynchronizationContext = If(Threading.SynchronizationContext.Current, Context)
-        Threading.ThreadPool.QueueUserWorkItem(
+        Dim worker As New Threading.Thread(
             Sub()
                 Dim page As Document
                 Try
@@ -101,12 +100,13 @@ Public Class Engine
                 Catch ex As System.Exception
                     page = New Document(Me, url, ex.Message, "text/plain")
                 End Try
-                If owner Is Nothing Then
-                    Show(mine, page)
-                Else
-                    owner.Post(Sub() Show(mine, page), Nothing)
-                End If
-            End Sub)
+                Try
+                    Host.BeginInvoke(New Action(Sub() Show(mine, page)))
+                Catch ex As InvalidOperationException
+                    ' The browser control was closed meanwhile.
+                End Try
+            End Sub) With {.IsBackground = True}
+        worker.Start()
     End Sub
 
     Private Sub Show(ByVal mine As Integer, ByVal page As Document)
@@ -124,6 +124,7 @@ Public Class Engine
         For redirects As Integer = 0 To 10
             Dim request As HttpWebRequest = CType(WebRequest.Create(MapAddress(target)), HttpWebRequest)
             request.AllowAutoRedirect = False
+            request.KeepAlive = False
             request.Headers(HttpRequestHeader.Cookie) = Cookies.GetCookieHeader(target)
             If postBody IsNot Nothing Then
                 request.Method = "POST"
@@ -198,8 +199,13 @@ Public Class Engine
     Public Sub Reload() Implements INavigation.Reload
         If Current IsNot Nothing Then Go(Current.Url)
     End Sub
+    ''' <summary>
+    ''' Mono's WebBrowser.Refresh() asks for ReloadOption.None (reload if expired) each time the
+    ''' control is enabled again, as when a message box closes. Pages here never expire, so that
+    ''' keeps the page; the other options reload it.
+    ''' </summary>
     Public Sub Reload(ByVal options As ReloadOption) Implements INavigation.Reload
-        Reload()
+        If options <> ReloadOption.None Then Reload()
     End Sub
     Public Sub [Stop]() Implements INavigation.Stop
         Threading.Interlocked.Increment(Ticket)

@@ -82,6 +82,7 @@ End Class
 ''' <summary>Test helper: the main window as the program opens it, and rows in the import's shape.</summary>
 Public Module Program
     Public Const PasswordKey As String = "ENCRYPTION_KEY_PLACEHOLDER"
+    Private DefaultSite As TestSite
 
     ''' <summary>Starts from the default settings and opens MainForm as My.Application does.</summary>
     Public Function OpenMainForm(ByVal ui As Ui) As ReRakuten2.MainForm
@@ -89,8 +90,16 @@ Public Module Program
         Return ShowMainForm(ui)
     End Function
 
-    ''' <summary>Opens MainForm on the settings as they are.</summary>
+    ''' <summary>
+    ''' Opens MainForm on the settings as they are, with the browser engine stand-in and a site
+    ''' stand-in (one on the stand-in's own data unless a test started its own).
+    ''' </summary>
     Public Function ShowMainForm(ByVal ui As Ui) As ReRakuten2.MainForm
+        Environment.SetEnvironmentVariable("MONO_BROWSER_ENGINE", "webkit")
+        If String.IsNullOrEmpty(Environment.GetEnvironmentVariable("SITE_STUB_ADDRESS")) Then
+            If DefaultSite Is Nothing Then DefaultSite = New TestSite()
+            Environment.SetEnvironmentVariable("SITE_STUB_ADDRESS", DefaultSite.Address)
+        End If
         Dim form As New ReRakuten2.MainForm()
         form.Show()
         ui.Pump(milliseconds:=300)
@@ -102,3 +111,37 @@ Public Module Program
         Return form.ListView1.Items.Add(New ListViewItem(New String() {title, "2026年12月01日 (火) 10時00分", url, quantity, maxBid, startPrice, buyNow, "", ""}))
     End Function
 End Module
+
+''' <summary>
+''' Test helper: the site stand-in on a free loopback port, on the given data file or the
+''' stand-in's own; the browser engine stand-in is pointed at it until it is disposed.
+''' </summary>
+Public Class TestSite
+    Implements IDisposable
+
+    Public ReadOnly Site As SiteStub.Site
+    Public ReadOnly Address As String
+
+    Public Sub New(Optional ByVal dataFile As String = Nothing)
+        Site = New SiteStub.Site(If(dataFile, IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "site-data.txt")))
+        Dim probe As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        probe.Start()
+        Dim port As Integer = CType(probe.LocalEndpoint, Net.IPEndPoint).Port
+        probe.Stop()
+        Site.Start(port)
+        Address = "http://127.0.0.1:" & port
+        Environment.SetEnvironmentVariable("SITE_STUB_ADDRESS", Address)
+    End Sub
+
+    ''' <summary>A data file of the test's own: the stand-in's account and the given item lines.</summary>
+    Public Shared Function DataFile(ByVal ParamArray items() As String) As String
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllLines(path, {"news|テスト用のポータル", "user|seller@example.jp|pass1234"}.Concat(items.Select(Function(i) "item|" & i)), Text.Encoding.UTF8)
+        Return path
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Site.Stop()
+        Environment.SetEnvironmentVariable("SITE_STUB_ADDRESS", Nothing)
+    End Sub
+End Class
