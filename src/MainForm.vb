@@ -202,6 +202,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     ' selectedIndex is copied straight across. This requires the site's lists to
                     ' match EndHour (0–23) and ResubmitCount (0–6) entry for entry.
@@ -219,6 +220,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     WebBrowser.Document.All.GetElementsByName("eTimestampHH")(0).SetAttribute("selectedIndex", EndHour.SelectedIndex)
                     WebBrowser.Document.All.GetElementsByName("exhibitionTimes")(0).SetAttribute("selectedIndex", ResubmitCount.SelectedIndex)
@@ -235,6 +237,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     WebBrowser.Document.All.GetElementsByName("eTimestampHH_FP")(0).SetAttribute("selectedIndex", EndHour.SelectedIndex)
                     WebBrowser.Document.All.GetElementsByName("exhibitionTimesFP")(0).SetAttribute("selectedIndex", ResubmitCount.SelectedIndex)
@@ -282,6 +285,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     WebBrowser.Document.All.GetElementsByName("eTimestampHH_FP")(0).SetAttribute("selectedIndex", EndHour.SelectedIndex)
                     WebBrowser.Document.All.GetElementsByName("exhibitionTimesFP")(0).SetAttribute("selectedIndex", ResubmitCount.SelectedIndex)
@@ -327,6 +331,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     WebBrowser.Document.All.GetElementsByName("eTimestampHH")(0).SetAttribute("selectedIndex", EndHour.SelectedIndex)
                     ' Index 1 picks the second element with this name. The page holds one copy per
@@ -366,6 +371,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "日時指定エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     WebBrowser.Document.All.GetElementsByName("eTimestampHH_FP")(0).SetAttribute("selectedIndex", EndHour.SelectedIndex)
                     WebBrowser.Document.All.GetElementsByName("exhibitionTimesFP")(0).SetAttribute("selectedIndex", ResubmitCount.SelectedIndex)
@@ -394,6 +400,7 @@ Public Class MainForm
                     Catch ex As Exception
                         ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "在庫確認エラー"
                         NextItemSubmit()
+                        Exit Sub
                     End Try
                     If WebBrowser.Document.All.GetElementsByName("mobileCaption")(0).GetAttribute("value") <> "" Then
                         WebBrowser.Document.All.GetElementsByName("isUsePCCaption")(0).SetAttribute("checked", "")

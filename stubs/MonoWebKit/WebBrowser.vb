@@ -55,6 +55,8 @@ Public Class Engine
     Private Current As Document
     Private Host As Windows.Forms.Control
     Private Ticket As Integer
+    ' The ticket of the page shown last: while it differs from Ticket, a page is loading.
+    Private Loaded As Integer
     Private ReadOnly Cookies As New CookieContainer()
 
     Public Function Load(ByVal handle As IntPtr, ByVal width As Integer, ByVal height As Integer) As Boolean
@@ -111,6 +113,7 @@ Public Class Engine
 
     Private Sub Show(ByVal mine As Integer, ByVal page As Document)
         If mine <> Ticket Then Return
+        Loaded = mine
         Dim starting As New LoadStartedEventArgs(page.Url, "")
         RaiseEvent LoadStarted(Me, starting)
         If starting.Cancel Then Return
@@ -200,12 +203,17 @@ Public Class Engine
         If Current IsNot Nothing Then Go(Current.Url)
     End Sub
     ''' <summary>
-    ''' Mono's WebBrowser.Refresh() asks for ReloadOption.None (reload if expired) each time the
-    ''' control is enabled again, as when a message box closes. Pages here never expire, so that
-    ''' keeps the page; the other options reload it.
+    ''' Mono's WebBrowser.Refresh() marks its document as not ready and asks for ReloadOption.None
+    ''' (reload if expired) each time the control is enabled again, as when a message box closes.
+    ''' Pages here never expire: a loaded page stays, and is marked ready again. The other options
+    ''' reload it.
     ''' </summary>
     Public Sub Reload(ByVal options As ReloadOption) Implements INavigation.Reload
-        If options <> ReloadOption.None Then Reload()
+        If options <> ReloadOption.None Then
+            Reload()
+        ElseIf Current IsNot Nothing AndAlso Loaded = Ticket Then
+            GetType(Windows.Forms.WebBrowserBase).GetField("documentReady", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(Host, True)
+        End If
     End Sub
     Public Sub [Stop]() Implements INavigation.Stop
         Threading.Interlocked.Increment(Ticket)

@@ -54,7 +54,7 @@ Partial Public Class Site
                     UserId = f(1)
                     Password = f(2)
                 Case "item"
-                    Items.Add(New Item With {.Id = f(1), .SaleType = f(2), .Relistable = f(3) = "yes", .Title = f(4), .Ended = f(5),
+                    Items.Add(New Item With {.Id = f(1), .SaleType = f(2), .Relistable = f(3) = "yes", .Done = f(3) = "done", .Title = f(4), .Ended = f(5),
                               .Quantity = CInt(f(6)), .MaxBid = CInt(f(7)), .StartPrice = CInt(f(8)), .BuyNow = CInt(f(9)),
                               .StockConfirm = f(10), .TaxCode = f(11), .MobileCaption = f(12)})
             End Select

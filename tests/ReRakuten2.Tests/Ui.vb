@@ -13,6 +13,8 @@ Public Class Ui
     Public ReadOnly Messages As New List(Of String)
     Public ReadOnly Answers As New Queue(Of DialogResult)
     Public ReadOnly OtherDialogs As New List(Of Form)
+    ''' <summary>Runs on each tick, also while the program waits in a loop of its own.</summary>
+    Public Watch As Action
     Private ReadOnly Answered As New HashSet(Of Form)
     Private WithEvents Ticker As New System.Windows.Forms.Timer With {.Interval = 50}
 
@@ -56,6 +58,7 @@ Public Class Ui
     End Property
 
     Private Sub Ticker_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Ticker.Tick
+        If Watch IsNot Nothing Then Watch()
         For Each dialog As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not dialog.Modal OrElse Answered.Contains(dialog) Then Continue For
             Answered.Add(dialog)
