@@ -15,6 +15,8 @@ Public Class Ui
     Public ReadOnly OtherDialogs As New List(Of Form)
     ''' <summary>Runs on each tick, also while the program waits in a loop of its own.</summary>
     Public Watch As Action
+    ' Drives any other modal dialog from its own message loop; without it the dialog is cancelled.
+    Public OnDialog As Action(Of Form)
     Private ReadOnly Answered As New HashSet(Of Form)
     Private WithEvents Ticker As New System.Windows.Forms.Timer With {.Interval = 50}
 
@@ -67,7 +69,11 @@ Public Class Ui
                 dialog.DialogResult = If(Answers.Count > 0, Answers.Dequeue(), DialogResult.OK)
             Else
                 OtherDialogs.Add(dialog)
-                dialog.DialogResult = DialogResult.Cancel
+                If OnDialog Is Nothing Then
+                    dialog.DialogResult = DialogResult.Cancel
+                Else
+                    dialog.BeginInvoke(OnDialog, dialog)
+                End If
             End If
         Next
     End Sub
