@@ -130,7 +130,7 @@ Public Class Document
         For Each field As HtmlNode In form.Descendants()
             Dim name As String = WebUtility.HtmlDecode(field.GetAttributeValue("name", ""))
             If name = "" OrElse field.Attributes.Contains("disabled") Then Continue For
-            Dim kind As String = field.GetAttributeValue("type", If(field.Name = "button", "submit", "text")).ToLowerInvariant()
+            Dim kind As String = Element.KindOf(field)
             Select Case field.Name
                 Case "select", "textarea"
                     add(name, Element.FieldValue(field))

@@ -26,11 +26,10 @@ Public Class Element
         End Get
     End Property
 
-    Private ReadOnly Property Kind() As String
-        Get
-            Return Html.GetAttributeValue("type", If(Html.Name = "button", "submit", "text")).ToLowerInvariant()
-        End Get
-    End Property
+    ' A field's type; a button submits unless it says otherwise.
+    Friend Shared Function KindOf(ByVal field As HtmlNode) As String
+        Return field.GetAttributeValue("type", If(field.Name = "button", "submit", "text")).ToLowerInvariant()
+    End Function
 
     Public ReadOnly Property All() As IElementCollection Implements IElement.All
         Get
@@ -140,7 +139,7 @@ Public Class Element
                     Html.Attributes.Remove(name)
                     Return
                 End If
-                If name = "checked" AndAlso Kind = "radio" Then
+                If name = "checked" AndAlso KindOf(Html) = "radio" Then
                     For Each other As HtmlNode In Page.FormOf(Html).Descendants("input")
                         If other.GetAttributeValue("type", "") = "radio" AndAlso other.GetAttributeValue("name", "") = Html.GetAttributeValue("name", "") Then other.Attributes.Remove("checked")
                     Next
@@ -178,7 +177,7 @@ Public Class Element
         Select Case member.ToLowerInvariant()
             Case "click"
                 If Html.Attributes.Contains("disabled") Then Return
-                Select Case Kind
+                Select Case KindOf(Html)
                     Case "submit", "image"
                         If Html.Name = "input" OrElse Html.Name = "button" Then Page.Submit(Page.FormOf(Html), Html)
                     Case "radio"

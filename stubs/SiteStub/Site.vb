@@ -158,7 +158,7 @@ Partial Public Class Site
         End If
         Dim session As Cookie = context.Request.Cookies("stub_session")
         If session Is Nothing OrElse Not Sessions.Contains(session.Value) Then
-            If path = "/login" AndAlso form.ContainsKey("u") AndAlso form("u") = UserId AndAlso form("p") = Password Then
+            If path = "/login" AndAlso SignsIn(form) Then
                 Dim token As String = Guid.NewGuid().ToString("N")
                 Sessions.Add(token)
                 context.Response.AppendHeader("Set-Cookie", "stub_session=" & token & "; Path=/")
@@ -188,6 +188,11 @@ Partial Public Class Site
         Answer(context, 404, "text/html", Page("<p>Not found</p>"))
     End Sub
 
+    ''' <summary>True when the form's fields u and p hold the seller's ID and password.</summary>
+    Private Function SignsIn(ByVal form As Dictionary(Of String, String)) As Boolean
+        Return form.ContainsKey("u") AndAlso form("u") = UserId AndAlso form.ContainsKey("p") AndAlso form("p") = Password
+    End Function
+
     Private Function FindItem(ByVal id As String) As Item
         Return Items.FirstOrDefault(Function(i) i.Id = id)
     End Function
@@ -207,7 +212,7 @@ Partial Public Class Site
     Private Sub Cancel(ByVal context As HttpListenerContext, ByVal item As Item, ByVal form As Dictionary(Of String, String))
         If item Is Nothing OrElse Not item.Listed Then
             Answer(context, 404, "text/html", Page("<p>Not found</p>"))
-        ElseIf form.ContainsKey("u") AndAlso form("u") = UserId AndAlso form("p") = Password Then
+        ElseIf SignsIn(form) Then
             item.Listed = False
             Answer(context, 200, "text/html", Page("<p>出品を取り消しました。</p>"))
         Else

@@ -111,13 +111,12 @@ Public Class ListTests
                        AddRow(form, "b", CopyUrl & "0", quantity:="10")
                        AddRow(form, "c", CopyUrl & "1", quantity:="9")
                        AddRow(form, "a", CopyUrl & "2", quantity:="100")
-                       Dim column As Func(Of Integer, String) = Function(c) String.Join(",", form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(c).Text))
                        Ui.ClickColumn(form.ListView1, 3)
-                       Assert.Equal("9,10,100", column(3))
+                       Assert.Equal("9,10,100", String.Join(",", Column(form, 3)))
                        Ui.ClickColumn(form.ListView1, 3)
-                       Assert.Equal("100,10,9", column(3))
+                       Assert.Equal("100,10,9", String.Join(",", Column(form, 3)))
                        Ui.ClickColumn(form.ListView1, 0)
-                       Assert.Equal("a,b,c", column(0))
+                       Assert.Equal("a,b,c", String.Join(",", Column(form, 0)))
                    End Using
                End Sub)
     End Sub

@@ -17,10 +17,6 @@ Public Class RelistTests
         ui.Pump(Function() ui.Messages.Skip(before).Contains("一括再出品が完了しました。"), 60000)
     End Sub
 
-    Private Shared Function Column(ByVal form As MainForm, ByVal index As Integer) As String()
-        Return form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(index).Text).ToArray()
-    End Function
-
     Private Shared Function BrowserMode(ByVal form As MainForm) As WebBrowserControler
         Return CType(GetType(MainForm).GetField("WebBrowerCtrl", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(form), WebBrowserControler)
     End Function

@@ -115,6 +115,11 @@ Public Module Program
         Return form
     End Function
 
+    ''' <summary>The texts of one column of the list, row by row.</summary>
+    Public Function Column(ByVal form As ReRakuten2.MainForm, ByVal index As Integer) As String()
+        Return form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(index).Text).ToArray()
+    End Function
+
     ''' <summary>Adds a row with the nine columns that the import creates.</summary>
     Public Function AddRow(ByVal form As ReRakuten2.MainForm, ByVal title As String, ByVal url As String, Optional ByVal quantity As String = "変更なし", Optional ByVal maxBid As String = "変更なし", Optional ByVal startPrice As String = "変更なし", Optional ByVal buyNow As String = "変更なし") As ListViewItem
         Return form.ListView1.Items.Add(New ListViewItem(New String() {title, "2026年12月01日 (火) 10時00分", url, quantity, maxBid, startPrice, buyNow, "", ""}))

@@ -18,10 +18,6 @@ Public Class WebTests
         Return form
     End Function
 
-    Private Shared Function Rows(ByVal form As MainForm, ByVal column As Integer) As String()
-        Return form.ListView1.Items.Cast(Of ListViewItem).Select(Function(i) i.SubItems(column).Text).ToArray()
-    End Function
-
     <Fact> Public Sub PortalLoadsAtStartAndImportThereIsRefused()
         Ui.Run(Sub(ui)
                    Using form As MainForm = OpenMainForm(ui)
@@ -40,12 +36,12 @@ Public Class WebTests
                        WaitForPage(ui, form, "https://my.auction.rakuten.co.jp/list/seller/ExhibitListFin?ext=3", ListMarker)
                        form.btnImportItem.PerformClick()
                        Assert.Equal("お試し版のためリストに取り込める商品は3件に制限されています。", ui.LastMessage)
-                       Assert.Equal({"カタログ商品 デジタルカメラ", "通常出品 腕時計", "固定価格 ノートセット"}, Rows(form, 0))
-                       Assert.StartsWith("2026年12月02日 (", Rows(form, 1)(1))
-                       Assert.EndsWith(") 21時30分", Rows(form, 1)(1))
-                       Assert.Equal({"https://my.auction.rakuten.co.jp/relist/1001", "https://my.auction.rakuten.co.jp/relist/1002", "http://my.auction.rakuten.co.jp/copy/1003"}, Rows(form, 2))
-                       Assert.Equal({"", "", "コピー再出品"}, Rows(form, 7))
-                       Assert.Equal({"変更なし", "変更なし", "変更なし"}, Rows(form, 5))
+                       Assert.Equal({"カタログ商品 デジタルカメラ", "通常出品 腕時計", "固定価格 ノートセット"}, Column(form, 0))
+                       Assert.StartsWith("2026年12月02日 (", Column(form, 1)(1))
+                       Assert.EndsWith(") 21時30分", Column(form, 1)(1))
+                       Assert.Equal({"https://my.auction.rakuten.co.jp/relist/1001", "https://my.auction.rakuten.co.jp/relist/1002", "http://my.auction.rakuten.co.jp/copy/1003"}, Column(form, 2))
+                       Assert.Equal({"", "", "コピー再出品"}, Column(form, 7))
+                       Assert.Equal({"変更なし", "変更なし", "変更なし"}, Column(form, 5))
                    End Using
                End Sub)
     End Sub
@@ -57,12 +53,12 @@ Public Class WebTests
                            WaitForPage(ui, form, "ExhibitListFin", ListMarker)
                            form.btnImportItem.PerformClick()
                            form.btnImportItem.PerformClick()
-                           Assert.Equal({"時計", "財布"}, Rows(form, 0))
+                           Assert.Equal({"時計", "財布"}, Column(form, 0))
                            Assert.Empty(ui.Messages)
                            form.btnResetList.PerformClick()
                            form.CheckBox1.Checked = True
                            form.btnImportItem.PerformClick()
-                           Assert.Equal({"コピー再出品", "コピー再出品"}, Rows(form, 7))
+                           Assert.Equal({"コピー再出品", "コピー再出品"}, Column(form, 7))
                        End Using
                    End Sub)
         End Using
