@@ -172,6 +172,7 @@ Public Class MainForm
                         MessageBox.Show("楽天オークションへのログインが5回以上繰り返されています。" & vbCrLf & _
                                         "アカウントロック防止のためソフトウェアを終了します。", "", MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Application.Exit()
+                        Exit Sub
                     End If
                     WebBrowser.Document.All.GetElementsByName("submit")(0).InvokeMember("click")
                 End If
@@ -480,13 +481,12 @@ Public Class MainForm
                 Catch ex As Exception
                     ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "エラー(unknown)"
                 End Try
-            End If
-            '次の商品の処理
-            If ListView1.CheckedItems(CurrentItem).SubItems.Item(2).Text.IndexOf("/copy/") > -1 Then
+            ElseIf ListView1.CheckedItems(CurrentItem).SubItems.Item(2).Text.IndexOf("/copy/") > -1 Then
                 ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "コピー完了"
             Else
                 ListView1.CheckedItems(CurrentItem).SubItems.Item(8).Text = "再出品完了"
             End If
+            '次の商品の処理
             NextItemSubmit()
             Exit Sub
         End If

@@ -102,23 +102,29 @@ Public Class RelistTests
         Using web As New TestSite(TestSite.DataFile(
                 "5001|normal|no|入力エラー品|2026/12/01 10:00|3|2|1000|5000|0|1|",
                 "5002|fixed|done|出品済み品|2026/12/02 11:00|3|2|300|300|0|1|",
-                "5003|fixed|no|未選択品|2026/12/03 12:00|3|2|300|300|0|1|"))
+                "5003|fixed|yes|他所で再出品|2026/12/03 12:00|3|2|300|300|0|1|"))
             Ui.Run(Sub(ui)
                        Using form As MainForm = Import(ui)
                            form.ListView1.Items(0).SubItems(4).Text = "5"
-                           form.ListView1.Items(0).Checked = True
-                           form.ListView1.Items(1).Checked = True
+                           form.checkAll.PerformClick()
                            form.Interval.Text = "2"
                            Dim seen As New HashSet(Of String)
                            ui.Watch = Sub() seen.Add(form.ListView1.Items(1).SubItems(8).Text)
+                           ' The third item is relisted elsewhere while its confirmation page shows, so the
+                           ' site refuses the final post. This handler goes before the program's own, which
+                           ' posts at once.
+                           Dim browser As WebBrowser = form.WebBrowser
+                           form.WebBrowser = Nothing
+                           AddHandler browser.DocumentCompleted, Sub() If browser.Document.Body.InnerText.Contains("以下の内容で出品します。") Then web.Site.Items(2).Done = True
+                           form.WebBrowser = browser
                            ' Mono's ListView applies a change made in code even when ItemCheck sets NewValue
                            ' back, so the test takes its own change back after the refusal.
                            Run(ui, form, Sub()
-                                             form.ListView1.Items(2).Checked = True
-                                             Assert.Contains("再出品処理中はチェックボックスの操作ができません。", ui.Messages)
                                              form.ListView1.Items(2).Checked = False
+                                             Assert.Contains("再出品処理中はチェックボックスの操作ができません。", ui.Messages)
+                                             form.ListView1.Items(2).Checked = True
                                          End Sub)
-                           Assert.Equal({"入力エラー", "フォームエラー(CP)", ""}, Column(form, 8))
+                           Assert.Equal({"入力エラー", "フォームエラー(CP)", "エラー(この商品はすでに再出品されています。)"}, Column(form, 8))
                            Assert.Contains("待ち時間（1秒）", seen)
                            Assert.Empty(web.Site.Listings)
                        End Using
