@@ -93,7 +93,7 @@ Partial Class MainForm
         Me.Splitter1 = New System.Windows.Forms.Splitter
         Me.Panel1 = New System.Windows.Forms.Panel
         Me.Label17 = New System.Windows.Forms.Label
-        Me.CheckBox1 = New System.Windows.Forms.CheckBox
+        Me.forceCopyFlg = New System.Windows.Forms.CheckBox
         Me.UserID = New System.Windows.Forms.TextBox
         Me.Password = New System.Windows.Forms.TextBox
         Me.Panel2 = New System.Windows.Forms.Panel
@@ -687,7 +687,7 @@ Partial Class MainForm
         'Panel1
         '
         Me.Panel1.Controls.Add(Me.Label17)
-        Me.Panel1.Controls.Add(Me.CheckBox1)
+        Me.Panel1.Controls.Add(Me.forceCopyFlg)
         Me.Panel1.Controls.Add(Me.ListView1)
         Me.Panel1.Controls.Add(Me.UserID)
         Me.Panel1.Controls.Add(Me.Password)
@@ -716,16 +716,16 @@ Partial Class MainForm
         Me.Label17.TabIndex = 25
         Me.Label17.Text = "※商品リスト取り込み時に設定してください。"
         '
-        'CheckBox1
+        'forceCopyFlg
         '
-        Me.CheckBox1.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
-        Me.CheckBox1.AutoSize = True
-        Me.CheckBox1.Location = New System.Drawing.Point(802, 213)
-        Me.CheckBox1.Name = "CheckBox1"
-        Me.CheckBox1.Size = New System.Drawing.Size(139, 16)
-        Me.CheckBox1.TabIndex = 24
-        Me.CheckBox1.Text = "コピー再出品を強制する"
-        Me.CheckBox1.UseVisualStyleBackColor = True
+        Me.forceCopyFlg.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.forceCopyFlg.AutoSize = True
+        Me.forceCopyFlg.Location = New System.Drawing.Point(802, 213)
+        Me.forceCopyFlg.Name = "forceCopyFlg"
+        Me.forceCopyFlg.Size = New System.Drawing.Size(139, 16)
+        Me.forceCopyFlg.TabIndex = 24
+        Me.forceCopyFlg.Text = "コピー再出品を強制する"
+        Me.forceCopyFlg.UseVisualStyleBackColor = True
         '
         'UserID
         '
@@ -850,7 +850,7 @@ Partial Class MainForm
     Friend WithEvents deleteOldItemFlg As System.Windows.Forms.CheckBox
     Friend WithEvents Label15 As System.Windows.Forms.Label
     Friend WithEvents TaxCode As System.Windows.Forms.ComboBox
-    Friend WithEvents CheckBox1 As System.Windows.Forms.CheckBox
+    Friend WithEvents forceCopyFlg As System.Windows.Forms.CheckBox
     Friend WithEvents Label16 As System.Windows.Forms.Label
     Friend WithEvents StockConfirm As System.Windows.Forms.ComboBox
     Friend WithEvents Label17 As System.Windows.Forms.Label

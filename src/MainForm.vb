@@ -99,7 +99,7 @@ Public Class MainForm
                 ' copy relist.
                 Dim itemUrl As String = StringControl.GetBetween2(data, "<A href=""", """>")
                 Dim itemType As String = StringControl.GetBetween2(data, "<A href=""", """>")
-                If CheckBox1.Checked = False And itemType.StartsWith("https://") Then
+                If forceCopyFlg.Checked = False And itemType.StartsWith("https://") Then
                     itemUrl = itemType
                     itemType = ""
                 Else

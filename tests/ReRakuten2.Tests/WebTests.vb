@@ -56,7 +56,7 @@ Public Class WebTests
                            Assert.Equal({"時計", "財布"}, Column(form, 0))
                            Assert.Empty(ui.Messages)
                            form.btnResetList.PerformClick()
-                           form.CheckBox1.Checked = True
+                           form.forceCopyFlg.Checked = True
                            form.btnImportItem.PerformClick()
                            Assert.Equal({"コピー再出品", "コピー再出品"}, Column(form, 7))
                        End Using
