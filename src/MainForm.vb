@@ -151,7 +151,7 @@ Public Class MainForm
         End If
     End Sub
 
-    Private Sub WebBrowser1_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser.DocumentCompleted
+    Private Sub WebBrowser_DocumentCompleted(ByVal sender As Object, ByVal e As System.Windows.Forms.WebBrowserDocumentCompletedEventArgs) Handles WebBrowser.DocumentCompleted
         ' The controller is created on the first completed page, once the browser has a document.
         If WebBrowerCtrl Is Nothing Then WebBrowerCtrl = New WebBrowserControler(WebBrowser)
         'HTML取得
